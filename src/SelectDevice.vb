@@ -1,4 +1,4 @@
-Imports LibRegistry
+Imports Microsoft.Win32
 Public Class SelectDevice
     Inherits System.Windows.Forms.Form
 
