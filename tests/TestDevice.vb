@@ -129,9 +129,9 @@ Module TestDevice
     Function NativeStderr(ByVal action As Action) As String
         Dim path As String = "/tmp/wlanipmanager-tests/stderr"
         Dim saved As Integer = dup(2)
-        Dim file As Integer = creat(path, &H1A4)
-        dup2(file, 2)
-        close(file)
+        Dim fd As Integer = creat(path, &H1A4)
+        dup2(fd, 2)
+        close(fd)
         Try
             action()
         Finally
