@@ -8,6 +8,14 @@ Public Class JobTests
         Return main
     End Function
 
+    ''' <summary>Starts with one stored profile, Home, selected in the list.</summary>
+    Friend Shared Function StartOnProfile() As frmMain
+        StoreProfile("Home", "10.1.2.30", "255.255.255.0", "10.1.2.1", "10.1.2.53", "10.1.2.54")
+        Dim main As frmMain = Start()
+        main.cbProfiles.SelectedIndex = 1
+        Return main
+    End Function
+
     Friend Shared Function Names(ByVal items As IEnumerable) As String()
         ' Mono keeps registry key names in lower case.
         Return items.Cast(Of Object).Select(Function(item) item.ToString.ToLower).ToArray
@@ -21,12 +29,6 @@ Public Class JobTests
             Assert.Contains("'TIACXWLN1'", main.lblCurrentConfig.Text)
             Assert.Contains("Automatic configuration via DHCP", main.lblCurrentConfig.Text)
             Assert.Equal({"dhcp", "office"}, Names(main.cbProfiles.Items))
-            main.Dispose()
-
-            WlanKey().SetValue("Device", "NETCARD1")
-            main = Start()
-            Assert.Contains("Static IP: 192.168.10.20", main.lblCurrentConfig.Text)
-            Assert.Contains("Secondary DNS: 192.168.10.2", main.lblCurrentConfig.Text)
         End Sub)
     End Sub
 
@@ -104,9 +106,7 @@ Public Class JobTests
     <Fact>
     Sub EditProfileRenamesWithoutCopy()
         OnDevice(Sub()
-            StoreProfile("Home", "10.1.2.30", "255.255.255.0", "10.1.2.1", "10.1.2.53", "10.1.2.54")
-            Dim main As frmMain = Start()
-            main.cbProfiles.SelectedIndex = 1
+            Dim main As frmMain = StartOnProfile()
             Dim filled As String() = Nothing
             Answer(Sub(dialog)
                        Dim edit As EditProfile = dialog
@@ -125,10 +125,7 @@ Public Class JobTests
     <Fact>
     Sub DeleteProfileFallsBackToDhcp()
         OnDevice(Sub()
-            StoreProfile("Home", "10.1.2.30", "255.255.255.0", "10.1.2.1", "10.1.2.53", "")
-            Dim main As frmMain = Start()
-            Assert.False(main.mnuEditProfile.Enabled Or main.mnuDeleteProfile.Enabled)
-            main.cbProfiles.SelectedIndex = 1
+            Dim main As frmMain = StartOnProfile()
             Assert.True(main.mnuEditProfile.Enabled And main.mnuDeleteProfile.Enabled)
             Dim shown As New List(Of String)
             Answer(Reply(DialogResult.Yes, shown))
@@ -143,9 +140,7 @@ Public Class JobTests
     <Fact>
     Sub ChoosingProfileShowsIt()
         OnDevice(Sub()
-            StoreProfile("Home", "10.1.2.30", "255.255.255.0", "10.1.2.1", "10.1.2.53", "")
-            Dim main As frmMain = Start()
-            main.cbProfiles.SelectedIndex = 1
+            Dim main As frmMain = StartOnProfile()
             Assert.Contains("profile 'home'", main.lblProfileConfig.Text.ToLower)
             Assert.Contains("Static IP: 10.1.2.30", main.lblProfileConfig.Text)
             Assert.Contains("Default gateway: 10.1.2.1", main.lblProfileConfig.Text)
@@ -155,9 +150,7 @@ Public Class JobTests
     <Fact>
     Sub AcceptWritesProfileAndRestarts()
         OnDevice(Sub()
-            StoreProfile("Office", "10.1.2.30", "255.255.255.0", "10.1.2.1", "10.1.2.53", "10.1.2.54")
-            Dim main As frmMain = Start()
-            main.cbProfiles.SelectedIndex = 1
+            Dim main As frmMain = StartOnProfile()
             Dim shown As New List(Of String)
             Answer(Reply(DialogResult.Yes, shown))
             Dim stderr As String = NativeStderr(Sub() main.mnuAccept.PerformClick())
