@@ -96,11 +96,11 @@ Public Class ConfigClass
             UseDHCP = 0
         End If
 
-        key.DeleteValue("EnableDHCP")
-        key.DeleteValue("IPAddress")
-        key.DeleteValue("SubnetMask")
-        key.DeleteValue("DefaultGateway")
-        key.DeleteValue("DNS")
+        key.DeleteValue("EnableDHCP", False)
+        key.DeleteValue("IPAddress", False)
+        key.DeleteValue("SubnetMask", False)
+        key.DeleteValue("DefaultGateway", False)
+        key.DeleteValue("DNS", False)
         Try
             ' EnableDHCP is a DWORD of 1 or 0. The addresses are multi-string values; IP, mask and
             ' gateway have one entry each, and DNS holds the primary server first, then the
@@ -112,6 +112,7 @@ Public Class ConfigClass
             key.SetValue("DNS", dns, RegistryValueKind.MultiString)
         Catch ex As Exception
             MsgBox(ex.Message)
+            key.Close()
             Return False
         End Try
         key.Close()
@@ -237,6 +238,7 @@ Public Class ConfigClass
             Profile.Close()
             i += 1
         Next
+        key.Close()
 
         Return Configs
 
@@ -268,6 +270,8 @@ Public Class ConfigClass
             Profile.SetValue("DefautGateway", d.txtGateway.Text)
             Profile.SetValue("PrimaryDNS", d.txtDNS1.Text)
             Profile.SetValue("SecondaryDNS", d.txtDNS2.Text)
+            Profile.Close()
+            key.Close()
         End If
         d.Dispose()
         ' Returns the new profile name, or "" when the dialog was cancelled.
@@ -295,6 +299,7 @@ Public Class ConfigClass
             ' no copy under its old name. An unchanged name is simply rewritten.
             key.DeleteSubKeyTree(Profile.Name)
 
+            Dim ConfigKey As RegistryKey = key
             key = key.CreateSubKey(s)
             key.SetValue("IPAddress", d.txtIP.Text)
             key.SetValue("SubnetMask", d.txtSubnet.Text)
@@ -302,6 +307,7 @@ Public Class ConfigClass
             key.SetValue("PrimaryDNS", d.txtDNS1.Text)
             key.SetValue("SecondaryDNS", d.txtDNS2.Text)
             key.Close()
+            ConfigKey.Close()
         End If
         d.Dispose()
         ' Returns the saved name, or "" when the dialog was cancelled.

@@ -151,6 +151,9 @@ Public Class JobTests
     Sub AcceptWritesProfileAndRestarts()
         OnDevice(Sub()
             Dim main As frmMain = StartOnProfile()
+            ' A DHCP adapter may hold no gateway or DNS value at all.
+            Tcpip("TIACXWLN1").DeleteValue("DefaultGateway")
+            Tcpip("TIACXWLN1").DeleteValue("DNS")
             Dim shown As New List(Of String)
             Answer(Reply(DialogResult.Yes, shown))
             Dim stderr As String = NativeStderr(Sub() main.mnuAccept.PerformClick())
