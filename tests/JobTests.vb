@@ -21,6 +21,21 @@ Public Class JobTests
         Return items.Cast(Of Object).Select(Function(item) item.ToString.ToLower).ToArray
     End Function
 
+    ''' <summary>Answers the Select device dialog with NETCARD1, noting the adapters it lists.</summary>
+    Friend Shared Function ChooseNetcard1(ByVal listed As List(Of String)) As Action(Of Form)
+        Return Sub(dialog)
+                   Dim choose As SelectDevice = dialog
+                   listed.AddRange(Names(choose.cbDevices.Items))
+                   choose.cbDevices.SelectedIndex = choose.cbDevices.FindStringExact("netcard1")
+                   choose.mnuAccept.PerformClick()
+               End Sub
+    End Function
+
+    Friend Shared Sub AssertOnNetcard1(ByVal main As frmMain)
+        Assert.Equal("netcard1", WlanKey().GetValue("Device").ToString.ToLower)
+        Assert.Contains("Static IP: 192.168.10.20", main.lblCurrentConfig.Text)
+    End Sub
+
     <Fact>
     Sub StartShowsStoredAdapterAndProfiles()
         OnDevice(Sub()
@@ -37,16 +52,10 @@ Public Class JobTests
         OnDevice(Sub()
             WlanKey().SetValue("Device", "GONE")
             Dim shown As New List(Of String)
-            Answer(Reply(DialogResult.OK, shown),
-                   Sub(dialog)
-                       Dim choose As SelectDevice = dialog
-                       choose.cbDevices.SelectedIndex = choose.cbDevices.FindStringExact("netcard1")
-                       choose.mnuAccept.PerformClick()
-                   End Sub)
+            Answer(Reply(DialogResult.OK, shown), ChooseNetcard1(New List(Of String)))
             Dim main As frmMain = Start()
             Assert.Equal({"Device 'GONE' not found. Please select your WLAN device"}, shown)
-            Assert.Equal("netcard1", WlanKey().GetValue("Device").ToString.ToLower)
-            Assert.Contains("Static IP: 192.168.10.20", main.lblCurrentConfig.Text)
+            AssertOnNetcard1(main)
         End Sub)
     End Sub
 
@@ -55,22 +64,15 @@ Public Class JobTests
         OnDevice(Sub()
             Registry.LocalMachine.CreateSubKey("Comm\NDISUIO\Parms")
             Dim main As frmMain = Start()
-            Dim listed As String() = Nothing
-            Answer(Sub(dialog)
-                       Dim choose As SelectDevice = dialog
-                       listed = Names(choose.cbDevices.Items)
-                       choose.cbDevices.SelectedIndex = choose.cbDevices.FindStringExact("netcard1")
-                       choose.mnuAccept.PerformClick()
-                   End Sub)
+            Dim listed As New List(Of String)
+            Answer(ChooseNetcard1(listed))
             main.mnuSelectDevice.PerformClick()
             Assert.Equal({"netcard1", "tiacxwln1"}, listed.OrderBy(Function(n) n))
-            Assert.Equal("netcard1", WlanKey().GetValue("Device").ToString.ToLower)
-            Assert.Contains("Static IP: 192.168.10.20", main.lblCurrentConfig.Text)
+            AssertOnNetcard1(main)
 
             Answer(Sub(dialog) CType(dialog, SelectDevice).mnuDecline.PerformClick())
             main.mnuSelectDevice.PerformClick()
-            Assert.Equal("netcard1", WlanKey().GetValue("Device").ToString.ToLower)
-            Assert.Contains("Static IP: 192.168.10.20", main.lblCurrentConfig.Text)
+            AssertOnNetcard1(main)
         End Sub)
     End Sub
 
