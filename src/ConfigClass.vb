@@ -126,11 +126,11 @@ Public Class ConfigClass
 
         Dim Config As New DeviceConfigClass
         Dim key As RegistryKey
-        Dim Keys As String()
+        Dim ValueNames As String()
         ' Starts as two empty entries, so a missing DNS value leaves both servers empty. A value
         ' with one entry leaves SecondaryDNS empty.
         Dim DNS As String() = New String() {"", ""}
-        Dim code As String
+        Dim ValueName As String
         Dim strarray As String()
 
         key = Registry.LocalMachine.OpenSubKey("Comm")
@@ -139,14 +139,14 @@ Public Class ConfigClass
         If Not key Is Nothing Then key = key.OpenSubKey("Tcpip", True)
         ' Returns Nothing when the adapter has no Tcpip key.
         If key Is Nothing Then Return Nothing
-        Keys = key.GetValueNames()
+        ValueNames = key.GetValueNames()
         ' Value names are matched without regard to case. If EnableDHCP is absent or cannot be
         ' read, the config keeps or falls back to DHCP.
-        For Each code In Keys
-            If code.ToLower.CompareTo("enabledhcp") = 0 _
+        For Each ValueName In ValueNames
+            If ValueName.ToLower.CompareTo("enabledhcp") = 0 _
             Then
                 Try
-                    If key.GetValue(code, 1) = 0 Then
+                    If key.GetValue(ValueName, 1) = 0 Then
                         Config.UsesDHCP = False
                     Else
                         Config.UsesDHCP = True
@@ -156,10 +156,10 @@ Public Class ConfigClass
                 End Try
             End If
 
-            If code.ToLower.CompareTo("ipaddress") = 0 _
+            If ValueName.ToLower.CompareTo("ipaddress") = 0 _
                 Then
                 Try
-                    strarray = key.GetValue(code)
+                    strarray = key.GetValue(ValueName)
                     ' Only the first entry of each multi-string value is used.
                     Config.IPAddress = strarray(0)
                 Catch ex As Exception
@@ -167,30 +167,30 @@ Public Class ConfigClass
                 End Try
             End If
 
-            If code.ToLower.CompareTo("subnetmask") = 0 _
+            If ValueName.ToLower.CompareTo("subnetmask") = 0 _
                 Then
                 Try
-                    strarray = key.GetValue(code)
+                    strarray = key.GetValue(ValueName)
                     Config.SubnetMask = strarray(0)
                 Catch ex As Exception
 
                 End Try
             End If
 
-            If code.ToLower.CompareTo("defaultgateway") = 0 _
+            If ValueName.ToLower.CompareTo("defaultgateway") = 0 _
                 Then
                 Try
-                    strarray = key.GetValue(code)
+                    strarray = key.GetValue(ValueName)
                     Config.DefautGateway = strarray(0)
                 Catch ex As Exception
 
                 End Try
             End If
 
-            If code.ToLower.CompareTo("dns") = 0 _
+            If ValueName.ToLower.CompareTo("dns") = 0 _
                 Then
                 Try
-                    DNS = key.GetValue(code)
+                    DNS = key.GetValue(ValueName)
                 Catch ex As Exception
 
                 End Try
