@@ -76,7 +76,7 @@ Public Class frmMain
 
 ' Loops back here after each device chosen in the dialog until a config is found for it.
 ' Cancelling the dialog ends the application instead.
-A:      DevConfig = Config.GetDeviceConfig(Device)
+ReadDeviceConfig: DevConfig = Config.GetDeviceConfig(Device)
         If DevConfig Is Nothing Then
             MsgBox("Device '" & Device & "' not found. Please select your WLAN device")
             frmSelectDevice = New SelectDevice
@@ -89,7 +89,7 @@ A:      DevConfig = Config.GetDeviceConfig(Device)
             End If
             ' A dialog that returns OK without a device also ends the application.
             If Not (Device Is Nothing) Then
-                GoTo A
+                GoTo ReadDeviceConfig
             End If
             System.Windows.Forms.Application.Exit()
             Exit Sub
