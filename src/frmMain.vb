@@ -116,9 +116,7 @@ ReadDeviceConfig: DevConfig = Config.GetDeviceConfig(Device)
             MsgBox("Error in writing device config!")
             Exit Sub
         Else
-            Dim x As MsgBoxResult
-            x = MsgBox("To apply the changes, the device needs to be restarted. Do you want to restart now?", MsgBoxStyle.YesNo)
-            If x = MsgBoxResult.Yes Then
+            If MsgBox("To apply the changes, the device needs to be restarted. Do you want to restart now?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 SysApi.ResetDevice()
             End If
         End If
