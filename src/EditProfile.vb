@@ -166,17 +166,17 @@ Public Class EditProfile
 
     Private Sub Text_GotFocus(ByVal sender As Object, _
             ByVal e As System.EventArgs) Handles txtDNS1.GotFocus, txtDNS2.GotFocus, txtGateway.GotFocus, txtIP.GotFocus, txtSubnet.GotFocus
-        Dim tmp As Integer
+        Dim hWnd As Integer
         ' Briefly capturing the mouse makes GetCapture return this text box's native handle.
         ' Capture is released at once, and the message goes to that handle's first child.
         CType(sender, System.Windows.Forms.TextBox).Capture = True
-        tmp = GetCapture()
+        hWnd = GetCapture()
         CType(sender, System.Windows.Forms.TextBox).Capture = False
         ' 获取指定窗口的子窗口
 
-        tmp = GetWindow(tmp, GW_CHILD)
+        hWnd = GetWindow(hWnd, GW_CHILD)
         ' 向某窗口传送一个消息
-        SendMessage(tmp, EM_SETINPUTMODE, 0, 2)
+        SendMessage(hWnd, EM_SETINPUTMODE, 0, 2)
     End Sub
 
 End Class
