@@ -18,13 +18,13 @@ Public Class SysApiClass
                                             As Integer
 
     Public Function ResetDevice() As Integer
-        Dim dump As Integer = 0
+        Dim BytesReturned As Integer = 0
         Dim ControlCode As Integer
 
         ControlCode = CTL_CODE(FILE_DEVICE_HAL, 15, _
                                  METHOD_BUFFERED, FILE_ANY_ACCESS)
         ' No input or output buffers are passed. The result is nonzero when the kernel accepts the
         ' request.
-        ResetDevice = KernelIoControl(ControlCode, IntPtr.Zero, 0, IntPtr.Zero, 0, dump)
+        ResetDevice = KernelIoControl(ControlCode, IntPtr.Zero, 0, IntPtr.Zero, 0, BytesReturned)
     End Function
 End Class
